@@ -48,7 +48,8 @@ static char *next(char **p) {
     e = strchr(s, '\n');
     *p = e ? e + 1 : s + strlen(s);
     if (e) *e = 0;
-    if (*s && s[strlen(s) - 1] == '\r') s[strlen(s) - 1] = 0;
+    size_t n = strlen(s);
+    if (n && s[n - 1] == '\r') s[n - 1] = 0;
     return s;
 }
 
@@ -100,18 +101,17 @@ int WritePrivateProfileString(const char *sec, const char *key, const char *val,
     FILE *o = open_memstream(&out, &len), *f;
     while ((line = next(&p))) {
         char *t = strdup(line), *name = section(t);
-        int drop = in && !key;
+        int drop = 0;
         if (name) {
             if (in && !done) fprintf(o, "%s=%s\r\n", key, val);
             done |= in;
             in = !strcasecmp(name, sec);
             found |= in;
-            drop = in && !key;
         } else if (in && key && value(t, key)) {
             if (!done) fprintf(o, "%s=%s\r\n", key, val);
             done = drop = 1;
         }
-        if (!drop) fprintf(o, "%s\r\n", line);
+        if (!drop && (key || !in)) fprintf(o, "%s\r\n", line);
         free(t);
     }
     if (!done && !found) fprintf(o, "[%s]\r\n", sec);
