@@ -69,11 +69,11 @@ Module Common1
                 iIndex = iExtListIndex + DEFAULT_IMAGE_COUNT
             Else
                 If bExcludeExt Then
+                    iImageList.Images.Add(Drawing.Icon.ExtractAssociatedIcon(iPath1).ToBitmap)
                     extensionList.Add(iPath1)
-                    iImageList.Images.Add(Drawing.Icon.ExtractAssociatedIcon(iPath1).ToBitmap)
                 Else
-                    extensionList.Add(strExt)
                     iImageList.Images.Add(Drawing.Icon.ExtractAssociatedIcon(iPath1).ToBitmap)
+                    extensionList.Add(strExt)
                 End If
                 ' With DEFAULT_IMAGE_COUNT 3, the first cached entry gets 0 + 3 = 3.
                 iIndex = extensionList.Count - 1 + DEFAULT_IMAGE_COUNT

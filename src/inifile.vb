@@ -8,7 +8,7 @@ ByVal lpKeyName As String, ByVal lpDefault As String, _
 <MarshalAs(UnmanagedType.LPTStr)> ByVal lpReturnedString As StringBuilder, _
 ByVal nSize As UInt32, ByVal lpFileName As String) As UInt32
 
-    <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString")>
+    <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString", CharSet:=CharSet.Auto)>
     Private Function WritePrivateProfileString(ByVal lpApplicationName As String, _
     ByVal lpKeyName As String, ByVal lpString As String, _
     ByVal lpFilename As String) As Boolean
@@ -56,7 +56,7 @@ ByVal nSize As UInt32, ByVal lpFileName As String) As UInt32
         '기존 ini file에 무분별하게 생성된 \n\0등을 제거한다.
 
         Dim readByte() As Byte = System.IO.File.ReadAllBytes(Path1)
-        Dim writeByte() As Byte
+        Dim writeByte() As Byte = {}
         Dim i As Long = 0
 
         For j As Long = 0 To readByte.Length - 1
