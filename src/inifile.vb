@@ -39,7 +39,7 @@ ByVal nSize As UInt32, ByVal lpFileName As String) As UInt32
             refreshIniFile(strFileName)
         End If
 
-        Return -(WritePrivateProfileString(strSection, strKey, strValue, strFileName)) 'Retruns Setion넣으면 해당 Key에 해당 Value를 corrrent ini File에 기록함
+        Return WritePrivateProfileString(strSection, strKey, strValue, strFileName) 'Retruns Setion넣으면 해당 Key에 해당 Value를 corrrent ini File에 기록함
     End Function
 
     Public Sub createNewIniFile(ByVal iPath1 As String)
