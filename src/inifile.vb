@@ -104,7 +104,7 @@ ByVal nSize As UInt32, ByVal lpFileName As String) As UInt32
             End If
             strIniPath = IO.Path.Combine(strIniPath, My.Application.Info.AssemblyName) & ".ini" 'iniPAth 겟
         End If
-            Return strIniPath
+        Return strIniPath
     End Function
 
 End Module
